@@ -330,7 +330,7 @@ Public Class physiotherapy_appointmentdetails_aspx
         Dim div As New HtmlGenericControl("div")
         SummaryDiv = div
         div.ID = "SummaryDiv"
-        CType(div, IAttributeAccessor).SetAttribute("style", "width:100%;height:100%; background-color:white;   padding: 3px;" & vbCrLf & "    width: 100%;" & vbCrLf & "    border: 1px rgb(208, 210, 211) inset; margin-top:3px; box-sizing:border-box;")
+        CType(div, IAttributeAccessor).SetAttribute("style", "width:100%;height:100%; background-color:white;   padding: 3px;" & vbCrLf & "    border: 1px rgb(208, 210, 211) inset; margin-top:3px; box-sizing:border-box;")
         Dim scheduleDiv As HtmlGenericControl
         Dim parser As IParserAccessor = div
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "        "))

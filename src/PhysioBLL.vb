@@ -13,8 +13,8 @@ Namespace Cylaza.Sysatro.CAS.Domain
                                              "FROM PHYSIO_BOOKING WHERE MACH_CODE = @MachCode AND BOOK_DATE BETWEEN @FromDate AND @ToDate " &
                                              "ORDER BY BOOK_DATE, BOOK_FRMTIME", con)
                 cmd.Parameters.AddWithValue("MachCode", MachCode)
-                cmd.Parameters.AddWithValue("FromDate", NpgsqlTypes.NpgsqlDbType.Date, FromDate.Date)
-                cmd.Parameters.AddWithValue("ToDate", NpgsqlTypes.NpgsqlDbType.Date, ToDate.Date)
+                cmd.Parameters.AddWithValue("FromDate", NpgsqlTypes.NpgsqlDbType.Date, FromDate)
+                cmd.Parameters.AddWithValue("ToDate", NpgsqlTypes.NpgsqlDbType.Date, ToDate)
                 Dim da As New NpgsqlDataAdapter(cmd)
                 da.Fill(dt)
             End Using

@@ -57,8 +57,8 @@ Public Class AppointmentDetailsTests
     <Fact>
     Public Sub ListsTheBookingsOfOneMachineInTheRange()
         PutBookings("T-LIST",
-                    {"05/12/2026", "14:05", "14:35", "P1", "Mr.X", " Smith ", "N", "N"},
-                    {"03/12/2026", "09:00", "09:30", "P2", "Mrs.", "Jones", "N", "N"},
+                    {"31/12/2026", "14:05", "14:35", "P1", "Mr.X", " Smith ", "N", "N"},
+                    {"01/12/2026", "09:00", "09:30", "P2", "Mrs.", "Jones", "N", "N"},
                     {"30/11/2026", "09:00", "09:30", "P3", "Dr.", "Early", "N", "N"},
                     {"01/01/2027", "09:00", "09:30", "P4", "Dr.", "Late", "N", "N"})
         PutBookings("T-OTHER", {"04/12/2026", "10:00", "10:30", "P5", "Ms.", "Other", "N", "N"})
@@ -66,8 +66,8 @@ Public Class AppointmentDetailsTests
         Dim rows = GridRows(Page(NewClient(True), "Equipment=T-LIST&FromDate=01/12/2026&ToDate=31/12/2026&Type=TOT"))
 
         Assert.Equal(2, rows.Count)
-        Assert.Equal({"1", "Mrs. Jones", "P2", "03/12/2026", "Ultrasound", "09:00 AM", "09:30 AM", "&nbsp;"}, rows(0))
-        Assert.Equal({"2", "Mr. Smith", "P1", "05/12/2026", "Ultrasound", "02:05 PM", "02:35 PM", "&nbsp;"}, rows(1))
+        Assert.Equal({"1", "Mrs. Jones", "P2", "01/12/2026", "Ultrasound", "09:00 AM", "09:30 AM", "&nbsp;"}, rows(0))
+        Assert.Equal({"2", "Mr. Smith", "P1", "31/12/2026", "Ultrasound", "02:05 PM", "02:35 PM", "&nbsp;"}, rows(1))
     End Sub
 
     <Fact>

@@ -3,6 +3,8 @@
 # database, its role and its schema, builds the site and the sign-in stand-in, then serves them.
 set -e
 cd "$(dirname "$0")"
+# service and nginx live in the sbin folders, which a plain PATH may lack.
+export PATH="$PATH:/usr/sbin:/sbin"
 
 missing=
 for package in mono-fastcgi-server4 libmono-system-web-extensions4.0-cil nginx-light llvm postgresql; do

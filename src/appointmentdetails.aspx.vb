@@ -49,19 +49,19 @@ Partial Class Radiology_AppointmentDetails
 
             Dim dtApp As New DataTable
             dtApp.Select()
-            ' When no row matches a filter, CopyToDataTable throws and the catch writes the
-            ' failure message; an unlisted type leaves the grid without data.
+            ' When no row matches a filter, the grid is bound to an empty table; an unlisted type
+            ' leaves the grid without data.
             Select Case sType
                 Case "APP"
-                    grdApp.DataSource = dt.Select("[BOOK_CANCEL]='N'").CopyToDataTable
+                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
                 Case "TOT"
-                    grdApp.DataSource = dt.Select().CopyToDataTable
+                    grdApp.DataSource = New DataView(dt).ToTable
                 Case "NEW"
-                    grdApp.DataSource = dt.Select("[PT_NO] is null and [BOOK_CANCEL]='N'").CopyToDataTable
+                    grdApp.DataSource = New DataView(dt, "[PT_NO] is null and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
                 Case "CON"
-                    grdApp.DataSource = dt.Select("[PTC_CONFIRM]='Y' and [BOOK_CANCEL]='N'").CopyToDataTable
+                    grdApp.DataSource = New DataView(dt, "[PTC_CONFIRM]='Y' and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
                 Case "CAN"
-                    grdApp.DataSource = dt.Select("[BOOK_CANCEL]='Y'").CopyToDataTable
+                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='Y'", "", DataViewRowState.CurrentRows).ToTable
             End Select
             grdApp.DataBind()
         Catch ex As Exception

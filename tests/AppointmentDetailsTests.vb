@@ -82,12 +82,12 @@ Public Class AppointmentDetailsTests
     End Sub
 
     <Fact>
-    Public Sub ReportsBadDatesAndEmptyRanges()
+    Public Sub ReportsBadDatesButNotEmptyRanges()
         Dim client = NewClient(True)
 
         Assert.StartsWith("Invalid From Date.", Page(client, "Equipment=T-LIST&FromDate=2026-12-01&ToDate=31/12/2026&Type=TOT"))
         Assert.StartsWith("Invalid To Date.", Page(client, "Equipment=T-LIST&FromDate=01/12/2026&Type=TOT"))
-        Assert.StartsWith("Failed to Retrieve Appointments.", Page(client, "Equipment=T-LIST&FromDate=01/12/2025&ToDate=31/12/2025&Type=TOT"))
+        Assert.DoesNotContain("Failed to Retrieve Appointments.", Page(client, "Equipment=T-LIST&FromDate=01/12/2025&ToDate=31/12/2025&Type=TOT"))
     End Sub
 
     <Fact>
@@ -104,5 +104,6 @@ Public Class AppointmentDetailsTests
         Assert.Equal({"Mr. Registered"}, names("CON"))
         Assert.Equal({"Mr. Cancelled"}, names("CAN"))
         Assert.Empty(names("XYZ"))
+        Assert.DoesNotContain("Failed to Retrieve Appointments.", Page(client, "Equipment=T-TYPE&FromDate=01/12/2026&ToDate=01/12/2026&Type=CAN"))
     End Sub
 End Class

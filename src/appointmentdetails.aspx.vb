@@ -47,8 +47,6 @@ Partial Class Radiology_AppointmentDetails
                 dt.Rows(i)("PTC_NAME") = dt.Rows(i)("PTC_PREFIX").ToString().Split("."c)(0) & ". " & Trim(CStr(dt.Rows(i)("PTC_NAME")))
             Next
 
-            Dim dtApp As New DataTable
-            dtApp.Select()
             ' When no row matches a filter, the grid is bound to an empty table; an unlisted type
             ' leaves the grid without data.
             Select Case sType

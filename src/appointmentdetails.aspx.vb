@@ -47,19 +47,19 @@ Partial Class Radiology_AppointmentDetails
                 dt.Rows(i)("PTC_NAME") = dt.Rows(i)("PTC_PREFIX").ToString().Split("."c)(0) & ". " & Trim(CStr(dt.Rows(i)("PTC_NAME")))
             Next
 
-            ' When no row matches a filter, the grid is bound to an empty table; an unlisted type
+            ' When no row matches a filter, the grid is bound to an empty view; an unlisted type
             ' leaves the grid without data.
             Select Case sType
                 Case "APP"
-                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
+                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows)
                 Case "TOT"
-                    grdApp.DataSource = New DataView(dt).ToTable
+                    grdApp.DataSource = dt
                 Case "NEW"
-                    grdApp.DataSource = New DataView(dt, "[PT_NO] is null and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
+                    grdApp.DataSource = New DataView(dt, "[PT_NO] is null and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows)
                 Case "CON"
-                    grdApp.DataSource = New DataView(dt, "[PTC_CONFIRM]='Y' and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows).ToTable
+                    grdApp.DataSource = New DataView(dt, "[PTC_CONFIRM]='Y' and [BOOK_CANCEL]='N'", "", DataViewRowState.CurrentRows)
                 Case "CAN"
-                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='Y'", "", DataViewRowState.CurrentRows).ToTable
+                    grdApp.DataSource = New DataView(dt, "[BOOK_CANCEL]='Y'", "", DataViewRowState.CurrentRows)
             End Select
             grdApp.DataBind()
         Catch ex As Exception
